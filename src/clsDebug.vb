@@ -1,0 +1,88 @@
+Option Strict On
+Option Explicit On
+'*******************************************************************************
+'Datei:            Infodlls.vb
+'
+'PACTware Versions:       4.0
+'Thema:            Assembly information
+'
+'Unit-Namespace:  PWUtil3
+'Assembly-Name:    PWUtil3.dll
+
+'******************************************************************************
+Imports PWID
+Imports System
+Imports System.Drawing
+Imports PWDotNetMagic
+
+
+''' <summary>
+''' Assembly information for debug
+''' </summary>
+''' <remarks></remarks>
+Public Class clsDebug
+    Implements IPACTwareDescriptor, IPACTwareInfomation
+    Private m_Name As String
+
+    Public ReadOnly Property id() As String Implements IPACTwareObject.id
+        Get
+            ' Fixed identifier reported for this utility assembly.
+            Return "{014E0071-2B69-4970-AB2E-34726133179A}"
+        End Get
+    End Property
+
+    Public ReadOnly Property typ() As PACTwareEnumObjectTyp Implements IPACTwareDescriptor.typ
+        Get
+            ' Declares this descriptor as a utility object.
+            Return PACTwareEnumObjectTyp.IT_Utility
+        End Get
+    End Property
+
+    Public ReadOnly Property version() As String Implements IPACTwareInfomation.Version
+        Get
+
+        End Get
+    End Property
+
+    Public ReadOnly Property Company() As String Implements IPACTwareInfomation.Company
+        Get
+            Return "Example Association"
+        End Get
+    End Property
+
+    Public ReadOnly Property CompanyIcon() As Drawing.Icon Implements IPACTwareInfomation.CompanyIcon
+        Get
+            Return Nothing
+        End Get
+    End Property
+
+    Public ReadOnly Property Description() As String Implements IPACTwareInfomation.Description
+        Get
+            Return ""
+        End Get
+    End Property
+
+
+    Public ReadOnly Property Icon() As Drawing.Icon Implements IPWBaseInfo.Icon
+        Get
+
+        End Get
+    End Property
+
+    Public ReadOnly Property Name() As String Implements IPWBaseInfo.Name
+        Get
+            Return m_Name
+        End Get
+    End Property
+
+    Public Sub New()
+        Dim assembly As System.Reflection.Assembly
+        ' GetCallingAssembly returns the assembly whose code called this constructor, so Name
+        ' describes the caller.
+        assembly = System.Reflection.Assembly.GetCallingAssembly
+        m_Name = assembly.FullName
+        ' FullName reads like "MyLib, Version=..., Culture=neutral". Only the simple name before
+        ' the first comma is kept.
+        m_Name = clsStringUtil.NextString(m_Name, ",")
+    End Sub
+End Class
