@@ -15,6 +15,13 @@ Option Explicit On
 Partial Public Class clsMenuItem
     Inherits clsPWBase
     Implements PWID.IPACTwareMenuItem
+    Private m_Caption As String
+    Private m_Checked As Boolean
+    Private m_Enabled As Boolean
+    Private m_Icon As Drawing.Icon
+    Private m_Parent As PWID.IPACTwareMenuItem
+    Private m_UiTyp As PWID.PACTwareEnumUserinterfaceType
+    Private m_UiTypInfo As String
 
     ''' <summary>
     ''' All properties are read-only and return the values handed to the constructor.

@@ -5,6 +5,8 @@ Imports PWID
 Partial Public Class clsProtocol
     Inherits clsPWBase
     Implements IPACTwareProtocol
+    Private m_Id As String
+    Private m_Name As String
 
     ''' <summary>
     ''' Both interface identifiers return m_Id, so they always agree.
