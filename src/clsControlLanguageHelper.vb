@@ -20,6 +20,7 @@ Imports System.Windows.Forms
 ''' <remarks>Stores the dafault values of a control until
 ''' dispose() is called</remarks>
 Public Class clsControlLanguageHelper
+    Implements IPWLanguage
 
 #Region "PRIVATE OBJECTS"
 
@@ -62,6 +63,8 @@ Public Class clsControlLanguageHelper
     ''' </summary>
     ''' <remarks></remarks>
     Private m_Disposed As Boolean
+
+    Private m_ID As String
 
 #End Region
 
@@ -258,6 +261,14 @@ Public Class clsControlLanguageHelper
 #End Region
 
 #Region "PUBLIC PROPERTIES"
+    Public ReadOnly Property ID() As String Implements IPWLanguage.ID
+        Get
+            If m_ID = "" Then
+                m_ID = clsGuid.GetGuid
+            End If
+            Return m_ID
+        End Get
+    End Property
 #End Region
 
 #Region "PUBLIC METHODS"
@@ -294,7 +305,7 @@ Public Class clsControlLanguageHelper
     ''' Updates Controls with language object values
     ''' </summary>
     ''' <remarks></remarks>
-    Public Sub Update()
+    Public Sub Update() Implements IPWLanguage.Update
         If m_Disposed Then
             Return
         End If

@@ -23,6 +23,7 @@ Imports PWDotNetMagic
 Public Class clsDebug
     Implements IPACTwareDescriptor, IPACTwareInfomation
     Private m_Name As String
+    Private m_Assembly As Reflection.Assembly
 
     Public ReadOnly Property id() As String Implements IPACTwareObject.id
         Get
@@ -40,7 +41,7 @@ Public Class clsDebug
 
     Public ReadOnly Property version() As String Implements IPACTwareInfomation.Version
         Get
-
+            Return m_Assembly.GetName.Version.ToString()
         End Get
     End Property
 
@@ -80,6 +81,7 @@ Public Class clsDebug
         ' GetCallingAssembly returns the assembly whose code called this constructor, so Name
         ' describes the caller.
         assembly = System.Reflection.Assembly.GetCallingAssembly
+        m_Assembly = assembly
         m_Name = assembly.FullName
         ' FullName reads like "MyLib, Version=..., Culture=neutral". Only the simple name before
         ' the first comma is kept.

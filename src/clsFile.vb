@@ -142,7 +142,7 @@ Public Class clsFile
         Dim test As String
         result = ""
         ' Scans backwards and stops at a dot or a separator. "C:\dir\data.tar.gz" gives "gz", and
-        ' "C:\a.b\file" gives "".
+        ' "C:\a.b\file" or "file" gives "".
         For idx = Len(File) To 1 Step -1
             test = Mid(File, idx, 1)
             If test = "\" Or test = "/" Then
@@ -154,6 +154,7 @@ Public Class clsFile
             End If
             result = test & result
         Next
+        If idx = 0 Then result = ""
         Return result
     End Function
 

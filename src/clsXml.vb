@@ -236,7 +236,7 @@ Public Class clsXml
         element = GetFirstElement(Path, rootnode)
         If Not element Is Nothing Then
             Try
-                ReturnValue = element.Value
+                ReturnValue = element.InnerText
             Catch
             End Try
         End If
