@@ -5,8 +5,8 @@
 set -e
 cd "$(dirname "$0")"
 if [ "$1" = example ]; then project=example/Example.vbproj; else project=tests/PWUtil3.Tests/PWUtil3.Tests.vbproj; fi
-dotnet build "$project" -nologo -v q -clp:ErrorsOnly -o out/"${1:-tests}"
 out=out/"${1:-tests}"
+dotnet build "$project" -nologo -v q -clp:ErrorsOnly -o $out
 gcc -shared -fPIC -o $out/libkernel32.so stubs/win32/kernel32.c
 gcc -shared -fPIC -o $out/libuser32.so stubs/win32/user32.c -lX11
 export MONO_IOMAP=all LD_LIBRARY_PATH="$PWD/$out${LD_LIBRARY_PATH:+:$LD_LIBRARY_PATH}"
