@@ -188,6 +188,7 @@ Public Class clsCollection
     ''' <remarks>May be used to change from vb6 collectionobjects</remarks>
     Friend Sub New(ByVal col As Collection)
         ' The given collection is wrapped directly, not copied.
+        m_LockObject = New Object
         m_Col = col
     End Sub
 #End Region

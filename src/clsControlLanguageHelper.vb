@@ -143,7 +143,7 @@ Public Class clsControlLanguageHelper
             ' A control that has no stored default gets "" as its fallback.
             oldvalue = CStr(m_Col.Item(controlname, ""))
             ' With no language file loaded, the stored default is applied unchanged.
-            If m_Language.File = "" Then
+            If m_Language Is Nothing OrElse m_Language.File = "" Then
                 value = oldvalue
             Else
                 value = GetString(controlname, oldvalue)
@@ -163,7 +163,7 @@ Public Class clsControlLanguageHelper
                 ' puts before positive numbers (" 2").
                 controlname = ctrl.Name & "_ColumnHeader" & Trim(Str(c.Index))
                 oldvalue = CStr(m_Col.Item(controlname, ""))
-                If m_Language.File = "" Then
+                If m_Language Is Nothing OrElse m_Language.File = "" Then
                     c.Text = oldvalue
                 Else
                     c.Text = GetString(controlname, oldvalue)
@@ -181,10 +181,13 @@ Public Class clsControlLanguageHelper
                 ' Keys are the combo name followed by the index, e.g. "cmbMode0". Unlike labels
                 ' and columns, entries always go through GetString, even without a language file.
                 controlname = ctrl.Name & i.ToString
-                oldvalue = CStr(m_Col.Item(controlname, ""))
-                ' Each entry is replaced by a String. An entry that was a clsDataItem no longer
-                ' carries its Id afterwards.
-                cmb.Items(i) = GetString(controlname, oldvalue)
+                oldvalue = m_Col.Item(controlname, "").ToString
+                ' Each entry is replaced by a String, or by a clsDataItem with the same Id and Tag.
+                If TypeOf cmb.Items(i) Is clsDataItem Then
+                    cmb.Items(i) = New clsDataItem(GetString(controlname, oldvalue), cmb.Items(i).Id, cmb.Items(i).Tag)
+                Else
+                    cmb.Items(i) = GetString(controlname, oldvalue)
+                End If
             Next
         End If
 

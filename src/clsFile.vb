@@ -101,14 +101,15 @@ Public Class clsFile
     End Sub
     Public Shared Sub ExtFileCopy(ByVal File As String, ByVal newfile As String)
         ' pruefe ob die zieldatei existiert 
-        'Wenn zieldatei existiert wird sie zuerst entfernt.
-        If FileExist(newfile) Then
+        'Wenn zieldatei und quelldatei existieren, wird die zieldatei zuerst entfernt.
+        If FileExist(newfile) And FileExist(File) Then
             ExtKill(newfile)
         End If
-        ' nun die datei kopieren
+        ' nun die datei kopieren; ein Fehler geht an den Aufrufer
         Try
             FileCopy(File, newfile)
         Catch e As Exception
+            Throw
         End Try
 
     End Sub

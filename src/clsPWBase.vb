@@ -62,9 +62,8 @@ Public Class clsPWBase
     Public Overridable ReadOnly Property version() As String Implements IPACTwareDescriptor.version
         Get
             Dim asm As Reflection.Assembly
-            ' GetCallingAssembly gives the assembly whose code called this getter, so the version
-            ' reported depends on the caller.
-            asm = Reflection.Assembly.GetCallingAssembly()
+            ' The assembly of the plug-in's own class, whoever reads the version.
+            asm = Me.GetType.Assembly
 
             Return asm.GetName.Version.ToString()
         End Get

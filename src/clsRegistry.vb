@@ -37,6 +37,7 @@ Public Class clsRegistry
             For listcount = 0 To UBound(singleSections)
                 value.Add(singleSections(listcount))
             Next
+            secKey.Close()
 
         Catch ex
         End Try
@@ -80,6 +81,7 @@ Public Class clsRegistry
                 ' defval is returned when the key or the value is missing, or when any exception
                 ' occurs.
                 value = regkey.GetValue(Key, defval)
+                regkey.Close()
             End If
 
         Catch ex As Exception
@@ -107,6 +109,7 @@ Public Class clsRegistry
             ' The registry kind follows the object type, e.g. String becomes REG_SZ and Integer
             ' becomes REG_DWORD.
             regkey.SetValue(Key, value)
+            regkey.Close()
             rval = True
 
         Catch ex As Exception
@@ -134,6 +137,7 @@ Public Class clsRegistry
 
             ' Throws when the value name does not exist, which is reported as False.
             regkey.DeleteValue(Key)
+            regkey.Close()
 
             rval = True
 
@@ -150,7 +154,8 @@ Public Class clsRegistry
         regKey = hKey.OpenSubKey(key, False)
 
         If Not IsNothing(regKey) Then
-            Return regKey.GetSubKeyNames()
+            GetRegSubKeyNames = regKey.GetSubKeyNames()
+            regKey.Close()
         Else
             ' With a missing key, a message box is shown and Nothing is returned.
             MsgBox("Registry-Eintrag nicht gefunden")

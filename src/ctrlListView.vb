@@ -125,6 +125,7 @@ Public Class ctrlListView
 
 #Region "SortHelper"
     Protected Overrides Sub OnResize(ByVal e As System.EventArgs)
+        MyBase.OnResize(e)
         With Me
         If .Columns.Count > 0 Then
             ' Width -2 sizes the last column to fill the remaining width.
@@ -136,6 +137,7 @@ Public Class ctrlListView
     ' Call Sorter from OnColumnClick
     Protected Overrides Sub OnColumnClick(ByVal e As System.Windows.Forms.ColumnClickEventArgs)
         Sorter(e.Column)
+        MyBase.OnColumnClick(e)
     End Sub
 
 #End Region

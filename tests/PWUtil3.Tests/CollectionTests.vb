@@ -21,6 +21,8 @@ Public Class CollectionTests
         Assert.True(col.Remove("ka"))
         Assert.Equal(2L, copy.Count)
         Assert.Equal("a", copy.Item(1))
+        SyncLock copy.SyncRoot
+        End SyncLock
     End Sub
 
     <Fact>

@@ -26,6 +26,7 @@ Public Class DescriptorTests
         Assert.Matches("^\{[0-9A-F-]{36}\}$", id)
         Assert.Equal(id, CType(base, IPACTwareDescriptor).id)
         Assert.Equal(GetType(DescriptorTests).Assembly.GetName().Version.ToString(), base.version)
+        Assert.Equal(GetType(clsPWBase).Assembly.GetName().Version.ToString(), New clsPWBase().version)
         base.Dispose()
         base.Dispose()
         Assert.True(base.IsDisposed)

@@ -16,6 +16,8 @@ Public Class FileTests
         IO.File.WriteAllText(target, "old")
         clsFile.ExtFileCopy(source, target)
         Assert.Equal("new", IO.File.ReadAllText(target))
+        Assert.ThrowsAny(Of Exception)(Sub() clsFile.ExtFileCopy(source & ".missing", target))
+        Assert.Equal("new", IO.File.ReadAllText(target))
         clsFile.ExtKill(source)
         clsFile.ExtKill(target)
         Assert.False(clsFile.FileExist(source))

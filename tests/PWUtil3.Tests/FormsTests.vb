@@ -80,6 +80,9 @@ Public Class FormsTests
         For Each row In {"b|2", "a|3", "c|1"}
             lv.Items.Add(New ListViewItem(row.Split("|"c)))
         Next
+        Dim clicks As Integer, resizes As Integer
+        AddHandler lv.ColumnClick, Sub() clicks += 1
+        AddHandler lv.Resize, Sub() resizes += 1
         frm.Controls.Add(lv)
         frm.Show()
         Application.DoEvents()
@@ -97,6 +100,8 @@ Public Class FormsTests
         click()
         Assert.Equal("abc", order())
         Assert.Equal(SortOrder.Descending, lv.Sorting)
+        Assert.Equal(2, clicks)
+        Assert.NotEqual(0, resizes)
 
         lv.SuspendLayout()
         lv.Items.Add(New ListViewItem({"d", "0"}))

@@ -54,7 +54,7 @@ Public Class LanguageTests
         Dim btn As New Button With {.Name = "btnA", .Text = "OK"}
         Dim keep As New Label With {.Name = "lblNo", .Text = "Fest", .Tag = "NOLANG"}
         Dim cmb As New ComboBox With {.Name = "cmbA"}
-        cmb.Items.Add("eins")
+        clsComboBox.AddComboItem(cmb, "eins", 7)
         Dim lv As New ListView With {.Name = "lvA"}
         lv.Columns.Add("Spalte")
         frm.Controls.AddRange(New Control() {lbl, btn, keep, cmb, lv})
@@ -65,10 +65,15 @@ Public Class LanguageTests
 
         Assert.True(lang.SetLanguage("ENG", True))
         Assert.Equal({"Window", "Hello", "Ok", "Press here", "Fest", "one", "Column"},
-                     {frm.Text, lbl.Text, btn.Text, tip.GetToolTip(btn), keep.Text, cmb.Items(0), lv.Columns(0).Text})
+                     {frm.Text, lbl.Text, btn.Text, tip.GetToolTip(btn), keep.Text, cmb.Items(0).ToString, lv.Columns(0).Text})
+        Assert.Equal(0, clsComboBox.SetComboItemData(cmb, 7, -1))
         Assert.True(lang.SetLanguage(0, True))
         Assert.Equal({"Fenster", "Hallo", "OK", "Hier klicken", "Fest", "eins", "Spalte"},
-                     {frm.Text, lbl.Text, btn.Text, tip.GetToolTip(btn), keep.Text, cmb.Items(0), lv.Columns(0).Text})
+                     {frm.Text, lbl.Text, btn.Text, tip.GetToolTip(btn), keep.Text, cmb.Items(0).ToString, lv.Columns(0).Text})
+        Dim other As New Form
+        other.Controls.Add(New Label With {.Name = "lblB", .Text = "Bleibt"})
+        Dim plain As New clsControlLanguageHelper(Nothing, other)
+        Assert.Equal("Bleibt", other.Controls(0).Text)
         frm.Dispose()
     End Sub
 End Class
