@@ -172,12 +172,8 @@ Public Class clsControlLanguageHelper
         ElseIf TypeOf ctrl Is ComboBox Then
             Dim cmb As ComboBox
             Dim i As Integer
-            Dim start As Integer
-            Dim last As Integer
             cmb = CType(ctrl, ComboBox)
-            start = 0
-            last = cmb.Items.Count - 1
-            For i = start To last
+            For i = 0 To cmb.Items.Count - 1
                 ' Keys are the combo name followed by the index, e.g. "cmbMode0". Unlike labels
                 ' and columns, entries always go through GetString, even without a language file.
                 controlname = ctrl.Name & i.ToString

@@ -77,12 +77,10 @@ Public Class clsDebug
     End Property
 
     Public Sub New()
-        Dim assembly As System.Reflection.Assembly
         ' GetCallingAssembly returns the assembly whose code called this constructor, so Name
         ' describes the caller.
-        assembly = System.Reflection.Assembly.GetCallingAssembly
-        m_Assembly = assembly
-        m_Name = assembly.FullName
+        m_Assembly = System.Reflection.Assembly.GetCallingAssembly
+        m_Name = m_Assembly.FullName
         ' FullName reads like "MyLib, Version=..., Culture=neutral". Only the simple name before
         ' the first comma is kept.
         m_Name = clsStringUtil.NextString(m_Name, ",")

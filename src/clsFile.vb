@@ -40,11 +40,10 @@ Public Class clsFile
     Public Shared Function TempPath() As String
 
         Dim sBuffer As String
-        Dim lResult As Integer
         ' The buffer holds 1024 characters but only 1023 are offered, leaving room for the
         ' terminating null.
         sBuffer = Space(1024)
-        lResult = GetTempPath(1023, sBuffer)
+        GetTempPath(1023, sBuffer)
         sBuffer = Trim(sBuffer)
         If VB.Right(sBuffer, 1) = vbNullChar Then
             sBuffer = Left(sBuffer, Len(sBuffer) - 1)

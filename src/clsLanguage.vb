@@ -58,7 +58,7 @@ Public Class clsLanguage
                 sbuf = langpath & "\" & sbuf
 
                 'Search for national language files
-                rval = (clsInifile.GetSettingIni(sbuf, MAINSECTION, "Language", ""))
+                rval = clsInifile.GetSettingIni(sbuf, MAINSECTION, "Language", "")
                 ' A file counts only if Main has a Language entry and its File entry equals the
                 ' file's own name, compared case-insensitively.
                 If rval <> "" Then
@@ -141,7 +141,7 @@ Public Class clsLanguage
         If File = "" Then
             rval = defvalue
         Else
-            rval = (clsInifile.GetSettingIni(File, section, name, defvalue))
+            rval = clsInifile.GetSettingIni(File, section, name, defvalue)
         End If
 
 
@@ -293,7 +293,6 @@ Public Class clsLanguage
     Public Function SetLanguageLcid(ByVal lcid As Integer, ByVal updateflag As Boolean) As Boolean
         Dim rval As Boolean
         Dim index As Integer
-        Dim language As LANGUAGE_DESC
         rval = False
         If Not m_Disposed Then
 
@@ -326,7 +325,6 @@ Public Class clsLanguage
     Public Function SetLanguage(ByVal typ As String, ByVal updateflag As Boolean) As Boolean
         Dim rval As Boolean
         Dim index As Integer
-        Dim language As LANGUAGE_DESC
         rval = False
         Dim doUpdate As Boolean = False
         If Not m_Disposed Then

@@ -15,11 +15,7 @@ Public Class clsPWBase
     ''' </summary>
     Private m_Disposed As Integer = 0
     Protected Overridable Function Dispose(ByVal disposing As Boolean) As Boolean
-        Dim rVal As Boolean = False
-
-        rVal = True
-
-        Return rVal
+        Return True
     End Function
 
     Public Sub Dispose() Implements IDisposable.Dispose

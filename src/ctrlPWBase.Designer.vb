@@ -22,7 +22,6 @@ Partial Class ctrlPWBase
     'Das Bearbeiten mit dem Code-Editor ist nicht möglich.
     <System.Diagnostics.DebuggerStepThrough()> _
     Private Sub InitializeComponent()
-        Dim resources As System.Resources.ResourceManager = New System.Resources.ResourceManager(GetType(ctrlPWBase))
         Me.SuspendLayout()
         '
         'ctrlPWBase
