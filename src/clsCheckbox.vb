@@ -27,7 +27,7 @@ Public Class clsCheckbox
     Public Shared Sub SetCheckbox(ByVal chk As CheckBox, _
             ByVal value As Short)
         ' Any non-zero value checks the box, so -1 and 5 both check it. Only 0 unchecks it.
-        chk.Checked = CBool(IIf(value <> 0, True, False))
+        chk.Checked = (value <> 0)
     End Sub
     ''' <summary>
     ''' Gets checkboxvalue

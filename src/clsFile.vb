@@ -105,11 +105,7 @@ Public Class clsFile
             ExtKill(newfile)
         End If
         ' nun die datei kopieren; ein Fehler geht an den Aufrufer
-        Try
-            FileCopy(File, newfile)
-        Catch e As Exception
-            Throw
-        End Try
+        FileCopy(File, newfile)
 
     End Sub
     ''' <summary>

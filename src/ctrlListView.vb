@@ -9,7 +9,7 @@ Public Class ctrlListView
     ''' <summary>
     ''' -1 means no column is sorted yet.
     ''' </summary>
-    Dim m_SortedColumn As Object = -1
+    Dim m_SortedColumn As Integer = -1
 
     Public Sub New()
         MyBase.New()
@@ -70,7 +70,7 @@ Public Class ctrlListView
     Public Overloads Sub ResumeLayout(ByVal performlayout As Boolean)
         MyBase.ResumeLayout(performlayout)
         If m_SortedColumn >= 0 Then
-            Dim col As Integer = CInt(m_SortedColumn)
+            Dim col As Integer = m_SortedColumn
             ' Clearing the column first makes Sorter treat it as new, so the order resets to
             ' ascending instead of toggling.
             m_SortedColumn = -1

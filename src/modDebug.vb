@@ -30,7 +30,7 @@ Friend Module modDebug
 
         ' The external tracer is only created when a window with this title is open; otherwise
         ' messages go to the host log alone.
-        If FindWindow(CInt(0), "SELBERO Debug Tracer") = 0 Then Return
+        If FindWindow(0, "SELBERO Debug Tracer") = 0 Then Return
 
         Try
             m_TracObj = CreateObject("FSDebugTrace.clsDebugTrace")
