@@ -28,7 +28,7 @@ Public Class clsDebug
     Public ReadOnly Property id() As String Implements IPACTwareObject.id
         Get
             ' Fixed identifier reported for this utility assembly.
-            Return "{014E0071-2B69-4970-AB2E-34726133179A}"
+            Return CCLASSID_DEBUG
         End Get
     End Property
 

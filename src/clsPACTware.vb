@@ -33,7 +33,7 @@ Public Class clsPACTware
 
     Public Sub New()
         ' A missing key or value gives "", the default passed here.
-        m_Path = clsRegistry.GetRegValue(Microsoft.Win32.Registry.LocalMachine, "Software\PACTware\PACTware 3.5\", "", "PATH", "")
+        m_Path = clsRegistry.GetRegValue(Microsoft.Win32.Registry.LocalMachine, REG_PACTWARE, "", "PATH", "")
         m_Path = clsFile.AddDirSep(m_Path)
         ' Subfolder names are appended directly, so m_Path has to end with a separator.
         m_XMLTemplatePath = m_Path & "XmlData\"
