@@ -13,7 +13,6 @@ Option Explicit On
 Imports PWID
 Imports System
 Imports System.Drawing
-Imports PWDotNetMagic
 
 
 ''' <summary>
