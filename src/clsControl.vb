@@ -57,16 +57,16 @@ Public Class clsControl
     ''' <remarks>Takes last number found in control name as index</remarks>
     Public Shared Function GetControlIndex(ByVal ctrl As Control) As Long
         Dim result As Long
-        Dim [char] As Long
+        Dim position As Long
         Dim name As String
         result = -1
         name = ctrl.Name
         ' Walks back from the end to find the trailing digits: "chkOption12" gives 12. A name with
         ' no trailing digits, or made only of digits, gives -1.
-        For [char] = name.Length To 1 Step -1
-            If Not IsNumeric(Mid(name, CInt([char]))) Then
-                If [char] < name.Length Then
-                    result = CLng(Mid(name, CInt([char] + 1)))
+        For position = name.Length To 1 Step -1
+            If Not IsNumeric(Mid(name, CInt(position))) Then
+                If position < name.Length Then
+                    result = CLng(Mid(name, CInt(position + 1)))
                 End If
                 Exit For
             End If

@@ -29,18 +29,18 @@ Public Class clsLanguage
     Private Sub InitialiseLanguageSupport(ByVal langdesfile As String, ByVal stdhelpfile As String, ByVal defext As String, ByVal defname As String, ByVal lcid As Integer)
         Dim rval As String, index As Short
         Dim language As LANGUAGE_DESC
-        Dim sbuf, bearpath As String
+        Dim sbuf, installpath As String
         Dim langpath As String
         Dim defindex As Short
 
 
-        bearpath = m_Pactware.Path
+        installpath = m_Pactware.Path
         ' Looks in the LANGUAGE subfolder first, then in the install folder itself. If neither
         ' exists, no files are searched.
-        langpath = bearpath & "LANGUAGE"
+        langpath = installpath & "LANGUAGE"
 
         If Not IO.Directory.Exists(langpath) Then
-            langpath = bearpath
+            langpath = installpath
             If Not IO.Directory.Exists(langpath) Then
                 langpath = ""
             End If

@@ -33,11 +33,11 @@ Public Class clsMenu
         Dim value As PWID.IPACTwareMenuItem = Nothing
 
         Try
-            ' A bad index or key is reported through ShowExeption, and Nothing is returned instead
+            ' A bad index or key is reported through ShowException, and Nothing is returned instead
             ' of an exception.
             value = m_Col.Item(index)
         Catch ex As Exception
-            ShowExeption(ex)
+            ShowException(ex)
         End Try
 
         Return value

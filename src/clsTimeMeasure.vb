@@ -9,8 +9,8 @@ Public Class clsTimeMeasure
     ''' "0:0:1:500", and whole days are dropped from Hours.
     ''' </summary>
     Public Overrides Function ToString() As String
-        Dim nowtime As TimeSpan = Now.Subtract(m_CreationTime)
-        Return nowtime.Hours.ToString & ":" & nowtime.Minutes.ToString & ":" & nowtime.Seconds.ToString & ":" & nowtime.Milliseconds.ToString
+        Dim elapsed As TimeSpan = Now.Subtract(m_CreationTime)
+        Return elapsed.Hours.ToString & ":" & elapsed.Minutes.ToString & ":" & elapsed.Seconds.ToString & ":" & elapsed.Milliseconds.ToString
     End Function
 
     Public Sub New()

@@ -45,7 +45,7 @@ Friend Module modDebug
     ''' that is missing or Add throws, a message box is shown instead. Every exception here is
     ''' swallowed, so reporting an error never throws.
     ''' </summary>
-    Public Sub ShowExeption(ByVal exp As Exception)
+    Public Sub ShowException(ByVal exp As Exception)
         Try
             Dim test As Boolean
             Dim stackframe As New System.Diagnostics.StackFrame(1)
@@ -85,17 +85,17 @@ Friend Module modDebug
         End Try
 
         If Not PWBOLog Is Nothing Then
-            Dim ndispaytype As PWID.PACTwareEnumLogTyp
+            Dim displaytype As PWID.PACTwareEnumLogTyp
             ' Unknown typ values are logged as Info.
             Select Case typ
                 Case PROT_ERROR
-                    ndispaytype = PWID.PACTwareEnumLogTyp.PACTwareEnumLogTyp_Error
+                    displaytype = PWID.PACTwareEnumLogTyp.PACTwareEnumLogTyp_Error
                 Case PROT_TRACE
-                    ndispaytype = PWID.PACTwareEnumLogTyp.PACTwareEnumLogTyp_Trace
+                    displaytype = PWID.PACTwareEnumLogTyp.PACTwareEnumLogTyp_Trace
                 Case Else
-                    ndispaytype = PWID.PACTwareEnumLogTyp.PACTwareEnumLogTyp_Info
+                    displaytype = PWID.PACTwareEnumLogTyp.PACTwareEnumLogTyp_Info
             End Select
-            PWBOLog.Add(m_DebugClass, ndispaytype, datastr)
+            PWBOLog.Add(m_DebugClass, displaytype, datastr)
         End If
 
     End Sub

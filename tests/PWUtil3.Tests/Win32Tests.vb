@@ -14,7 +14,7 @@ Public Class Win32Tests
         Assert.Equal("def", clsInifile.GetSettingIni(file, "Main", "Key", "def"))
     End Sub
 
-    ''' <summary>Item with a missing key goes through ShowExeption: the tracer line and a message box.</summary>
+    ''' <summary>Item with a missing key goes through ShowException: the tracer line and a message box.</summary>
     <Fact>
     Public Sub BadMenuIndexIsTracedAndShown()
         Dim tracer As New Form With {.Text = "SELBERO Debug Tracer"}
