@@ -24,7 +24,7 @@ Public Class clsPACTware
         End Get
     End Property
 
-    Private m_XMLSchemaPath As Object
+    Private m_XMLSchemaPath As String
     Public ReadOnly Property XMLSchemaPath() As String
         Get
             Return m_XMLSchemaPath
